@@ -124,6 +124,7 @@ Partial Class Members_Member_HistoryOfChangeCode
             Session("LangID") = 1
         End If
         strLangIndex = "lang" & Session("LangID").ToString
+        strLangColumnName = strLangIndex
 
 
         dtLangData = POSBackOfficeReport.BackOfficeReport.GetLanguageDataTable(strTxtFilePath, strTxtFileName, CStr(intLangFileNo), 1)
