@@ -106,9 +106,10 @@ Public Class HistoryOfChangeCodeTests
     <Fact>
     Public Sub View_Range_EndsWithItsLastDayOrBeforeTheQueryStringsToDate()
         page.SetField("ReportDate", "optDateRange")
-        For Each field In {"cboRangeStartDay=5", "cboRangeStartMonth=3", "cboRangeEndDay=10", "cboRangeEndMonth=3"}
-            page.SetField(field.Split("="c)(0), field.Split("="c)(1))
-        Next
+        page.SetField("cboRangeStartDay", "5")
+        page.SetField("cboRangeStartMonth", "3")
+        page.SetField("cboRangeEndDay", "10")
+        page.SetField("cboRangeEndMonth", "3")
         page.SetField("cboRangeStartYear", CStr(TestData.Year))
         page.SetField("cboRangeEndYear", CStr(TestData.Year))
         page.Post("cmdDisplayReport")
