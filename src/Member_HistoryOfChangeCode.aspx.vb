@@ -402,6 +402,7 @@ Partial Class Members_Member_HistoryOfChangeCode
             dtmFromDate = CDate(Request.QueryString("fromdate"))
             dtmToDate = CDate(Request.QueryString("toDate"))
             strReportHeader = strReportHeader & "(" & dtmFromDate.ToString("dd MMMM yyyy", displayInvc) & "-" & dtmToDate.ToString("dd MMMM yyyy", displayInvc) & ")"
+            dtmToDate = dtmToDate.AddDays(1)
         Else
             If optMonthly.Checked Then                              '================Monthly
                 Try
@@ -508,7 +509,7 @@ Partial Class Members_Member_HistoryOfChangeCode
         Dim strStyleSheet As String
         Dim strEncoderType As String
 
-        strStyleSheet = Replace(UCase(System.IO.Path.GetDirectoryName(Request.ServerVariables("PATH_TRANSLATED"))), UCase("LinkOtherSystemReports"), "") & "StyleSheet\admin.css"
+        strStyleSheet = Replace(UCase(System.IO.Path.GetDirectoryName(Request.ServerVariables("PATH_TRANSLATED")) & "\"), UCase("LinkOtherSystemReports\"), "") & "StyleSheet\admin.css"
         strEncoderType = BackOfficeSettingSQL.BackOfficeSettingWebUtil.GetExportCharSetWhenExportToExcel()
 
         Util.ExportData(CStr(Session("ReportResult")), strFileName, strStyleSheet, strEncoderType, -1)

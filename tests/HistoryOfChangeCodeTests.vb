@@ -104,7 +104,7 @@ Public Class HistoryOfChangeCodeTests
     End Sub
 
     <Fact>
-    Public Sub View_Range_EndsWithItsLastDayOrBeforeTheQueryStringsToDate()
+    Public Sub View_Range_EndsWithItsLastDayAlsoWhenTheQueryStringGivesIt()
         page.SetField("ReportDate", "optDateRange")
         page.SetField("cboRangeStartDay", "5")
         page.SetField("cboRangeStartMonth", "3")
@@ -117,7 +117,7 @@ Public Class HistoryOfChangeCodeTests
         Assert.EndsWith($"(05 March {TestData.Year}-10 March {TestData.Year})", page.Div("HeaderResult"))
 
         page.Post("cmdDisplayReport", $"?fromDate={TestData.Year}-03-31&toDate={TestData.Year}-04-01")
-        Assert.Equal({$"31 March {TestData.Year} 23:30:00"}, Column(page.Rows(), 0))
+        Assert.Equal({$"31 March {TestData.Year} 23:30:00", $"01 April {TestData.Year} 00:00:00"}, Column(page.Rows(), 0))
     End Sub
 
     <Fact>
